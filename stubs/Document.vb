@@ -51,7 +51,7 @@ Namespace DataDynamics.ActiveReports.Document
 
         Private Shared Function CreateSurface() As Graphics
             Dim g = Graphics.FromImage(New Bitmap(1, 1))
-            g.PageUnit = GraphicsUnit.Inch
+            g.PageUnit = GraphicsUnit.Pixel
             Return g
         End Function
 
@@ -62,7 +62,9 @@ Namespace DataDynamics.ActiveReports.Document
 
         Friend Shared Function Measure(ByVal text As String, ByVal font As Font, ByVal width As Single) As SizeF
             SyncLock Surface
-                Return Surface.MeasureString(text, font, New SizeF(width, Single.MaxValue))
+                Dim dpi As Single = Surface.DpiX
+                Dim size = Surface.MeasureString(text, font, New SizeF(Math.Min(width, 100000.0F / dpi) * dpi, Single.MaxValue))
+                Return New SizeF(size.Width / dpi, size.Height / dpi)
             End SyncLock
         End Function
 
