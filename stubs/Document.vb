@@ -68,33 +68,36 @@ Namespace DataDynamics.ActiveReports.Document
             End SyncLock
         End Function
 
-        ''' <summary>Draws the page with its top left corner at the origin of g, in inches.</summary>
+        ''' <summary>Draws the page with its top left corner at the origin of g, in pixels of g's resolution
+        ''' (Mono lays text out wrongly in inch units).</summary>
         Public Sub Draw(ByVal g As Graphics)
-            g.PageUnit = GraphicsUnit.Inch
-            g.FillRectangle(Brushes.White, 0, 0, Width, Height)
+            g.PageUnit = GraphicsUnit.Pixel
+            Dim dpi As Single = g.DpiX
+            g.FillRectangle(Brushes.White, 0, 0, Width * dpi, Height * dpi)
             For Each item In Items
-                Using pen As New Pen(item.Color, item.LineWeight / 96.0F), brush As New SolidBrush(item.Color)
+                Dim x = item.X * dpi, y = item.Y * dpi, w = item.Width * dpi, h = item.Height * dpi
+                Using pen As New Pen(item.Color, item.LineWeight * dpi / 96.0F), brush As New SolidBrush(item.Color)
                     Select Case item.Kind
                         Case ItemKind.Text
                             Using format As New StringFormat With {.Alignment = CType(item.Alignment, StringAlignment), .FormatFlags = StringFormatFlags.NoClip}
-                                g.DrawString(item.Text, item.Font, brush, New RectangleF(item.X, item.Y, item.Width, item.Height), format)
+                                g.DrawString(item.Text, item.Font, brush, New RectangleF(x, y, w, h), format)
                             End Using
                         Case ItemKind.Line
-                            g.DrawLine(pen, item.X, item.Y, item.X + item.Width, item.Y + item.Height)
+                            g.DrawLine(pen, x, y, x + w, y + h)
                         Case ItemKind.Rectangle
-                            g.DrawRectangle(pen, item.X, item.Y, item.Width, item.Height)
+                            g.DrawRectangle(pen, x, y, w, h)
                         Case ItemKind.RoundRect
                             Using path As New GraphicsPath
-                                Dim d As Single = Math.Max(item.Radius * 2, 0.001F)
-                                path.AddArc(item.X, item.Y, d, d, 180, 90)
-                                path.AddArc(item.X + item.Width - d, item.Y, d, d, 270, 90)
-                                path.AddArc(item.X + item.Width - d, item.Y + item.Height - d, d, d, 0, 90)
-                                path.AddArc(item.X, item.Y + item.Height - d, d, d, 90, 90)
+                                Dim d As Single = Math.Max(item.Radius * 2 * dpi, 0.1F)
+                                path.AddArc(x, y, d, d, 180, 90)
+                                path.AddArc(x + w - d, y, d, d, 270, 90)
+                                path.AddArc(x + w - d, y + h - d, d, d, 0, 90)
+                                path.AddArc(x, y + h - d, d, d, 90, 90)
                                 path.CloseFigure()
                                 g.DrawPath(pen, path)
                             End Using
                         Case ItemKind.Image
-                            g.DrawImage(item.Image, item.X, item.Y, item.Width, item.Height)
+                            g.DrawImage(item.Image, x, y, w, h)
                     End Select
                 End Using
             Next

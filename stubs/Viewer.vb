@@ -113,8 +113,8 @@ Namespace DataDynamics.ActiveReports.Viewer
             Dim top As Single = Gap
             For Each page In _Document.Pages
                 Dim state = e.Graphics.Save()
-                e.Graphics.PageUnit = GraphicsUnit.Inch
-                e.Graphics.TranslateTransform(Gap, top)
+                e.Graphics.PageUnit = GraphicsUnit.Pixel
+                e.Graphics.TranslateTransform(Gap * e.Graphics.DpiX, top * e.Graphics.DpiY)
                 page.Draw(e.Graphics)
                 e.Graphics.Restore(state)
                 top += page.Height + Gap
