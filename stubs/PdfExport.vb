@@ -1,7 +1,6 @@
 ' Stand-in for the reporting library DataDynamics.ActiveReports (no registry serves it): PDF export of a
 ' document's pages, handed to PDFsharp. Its fonts come from the DejaVu files of Debian's fonts-dejavu-core.
 Imports PdfSharp.Drawing
-Imports PdfSharp.Drawing.Layout
 Imports PdfSharp.Fonts
 
 Namespace DataDynamics.ActiveReports.Export.Pdf
@@ -26,9 +25,13 @@ Namespace DataDynamics.ActiveReports.Export.Pdf
                             Select Case item.Kind
                                 Case Global.DataDynamics.ActiveReports.Document.ItemKind.Text
                                     Dim style = If(item.Font.Bold, XFontStyleEx.Bold, XFontStyleEx.Regular)
-                                    Dim formatter As New XTextFormatter(g) With {.Alignment = CType(item.Alignment + 1, XParagraphAlignment)}
-                                    formatter.DrawString(item.Text, New XFont(item.Font.Name, item.Font.SizeInPoints, style), New XSolidBrush(pen.Color),
-                                                         New XRect(box.X, box.Y, Math.Max(box.Width, 1), pdfPage.Height.Point))
+                                    Dim font As New XFont(item.Font.Name, item.Font.SizeInPoints, style)
+                                    Dim format As New XStringFormat With {.Alignment = CType(item.Alignment, XStringAlignment), .LineAlignment = XLineAlignment.Near}
+                                    ' One line per line of the text, never wrapped: PDF fonts are wider than the measured ones.
+                                    For Each line In item.Text.Split(ChrW(10))
+                                        g.DrawString(line.TrimEnd(ChrW(13)), font, New XSolidBrush(pen.Color), New XRect(box.X, box.Y, box.Width, font.GetHeight()), format)
+                                        box.Y += font.GetHeight()
+                                    Next
                                 Case Global.DataDynamics.ActiveReports.Document.ItemKind.Line
                                     g.DrawLine(pen, box.X, box.Y, box.X + box.Width, box.Y + box.Height)
                                 Case Global.DataDynamics.ActiveReports.Document.ItemKind.Rectangle
