@@ -109,8 +109,16 @@ Public Class ReportTests
         Dim Cartella = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString)
         Environment.SetEnvironmentVariable("REPORTS_PRINTER_DIR", Cartella)
         Dim Report = Nuovo("ORARIO MENSILE", ReportConfig_New.valTipoDiStampa.Stampante)
+        Dim Scaduto As Boolean
+        Dim Limite As New Timer With {.Interval = 20000}
+        AddHandler Limite.Tick, Sub()
+                                    Scaduto = True
+                                    Report.Close()
+                                End Sub
+        Limite.Start()
         Application.Run(Report)
-        Assert.True(Report.IsDisposed)
+        Limite.Stop()
+        Assert.False(Scaduto, "The form did not close itself.")
         Assert.Equal(5, IO.Directory.GetFiles(Cartella, "*_copy1_page*.png").Length)
         Assert.Empty(IO.Directory.GetFiles(Cartella, "*_copy2_*"))
     End Sub
