@@ -296,12 +296,14 @@ Public Class OrarioMensile_Dettaglio
     End Sub
     Private Sub Detail1_Format(ByVal sender As Object, ByVal e As EventArgs) Handles Detail1.Format
         ' A non-empty note goes just below the day line, and the section grows to fit it. An empty
-        ' note is hidden, so Detail1_BeforePrint lets the separators run to the section's height.
+        ' note is hidden and the section ends again below the day line, so Detail1_BeforePrint lets
+        ' the separators run to the section's height.
         If txtNote.Text.Length > 0 Then
             txtNote.Top = lblGiornoDescrizione.Top + lblGiornoDescrizione.Height + CmToInch(0.05)
             Detail1.Height = txtNote.Top + txtNote.Height
             txtNote.Visible = True
         Else
+            Detail1.Height = lblGiornoDescrizione.Top + lblGiornoDescrizione.Height
             txtNote.Visible = False
         End If
     End Sub

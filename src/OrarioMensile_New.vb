@@ -149,7 +149,7 @@ Public Class OrarioMensile_New
             .Top = txtTitoloStampa.Top
             .Font = PageStd.Font
             .Font = New Drawing.Font(PageStd.Font.Name, PageStd.Font.Size, FontStyle.Bold, GraphicsUnit.Point)
-            .Width = txtTitoloStampa.Left + (txtData.Left + txtData.Width)
+            .Width = txtData.Left - CmToInch(0.2F)
             .Alignment = TextAlignment.Right
             ' The period title is localized label 793 for job orders or 714 for employees,
             ' followed by the month name and the year.
@@ -274,10 +274,10 @@ Public Class OrarioMensile_New
                         If myrow("Note") Is System.DBNull.Value Then
                             myrow("Note") = Ora.Note
                         Else
-                            ' A new note is appended unless it contains the notes so far, with " +
-                            ' " added to both. Example: stored "A" and new "A" is skipped; stored
-                            ' "A" and new "B" gives "A + B".
-                            If Not String.Concat(Ora.Note, " + ").Contains(String.Concat(myrow("Note").ToString, " + ")) Then
+                            ' A new note is appended unless the notes so far already hold it, with
+                            ' " + " added around both. Example: stored "A + B" and new "A" is
+                            ' skipped; stored "A" and new "B" gives "A + B".
+                            If Not String.Concat(" + ", myrow("Note").ToString, " + ").Contains(String.Concat(" + ", Ora.Note, " + ")) Then
                                 ' The separator is added only when the stored notes are not blank.
                                 If myrow("Note").ToString.Trim.Length > 0 Then myrow("Note") = myrow("Note").ToString & " + "
                                 myrow("Note") = myrow("Note").ToString & Ora.Note

@@ -90,6 +90,10 @@ Public Class ReportTests
                                             Assert.Equal({"39 h 45", "2 h 15", "1 gg", "42 h"}, Totali(Pagine, "Rossi Mario", 4))
                                             Assert.Equal({"26 h 45", "2 h", "28 h 45"}, Totali(Pagine, "Verdi Luca", 3))
                                             Assert.DoesNotContain("Neri Paolo", Testi(Pagine))
+                                            ' The period title ends before the date, and a row after a note row is as tall as one before it.
+                                            Dim Voce = Function(Testo As String) Pagine(0).Items.First(Function(i) i.Text = Testo)
+                                            Assert.InRange(Voce("Orario mensile dipendenti dicembre 2026").X + Voce("Orario mensile dipendenti dicembre 2026").Width, 0, Voce(Now.Date.ToShortDateString).X)
+                                            Assert.Equal(Voce("2").Y - Voce("1").Y, Voce("6").Y - Voce("5").Y, 3)
                                         End Sub)
     End Sub
 
@@ -119,7 +123,7 @@ Public Class ReportTests
         Application.Run(Report)
         Limite.Stop()
         Assert.False(Scaduto, "The form did not close itself.")
-        Assert.Equal(5, IO.Directory.GetFiles(Cartella, "*_copy1_page*.png").Length)
+        Assert.Equal(3, IO.Directory.GetFiles(Cartella, "*_copy1_page*.png").Length)
         Assert.Empty(IO.Directory.GetFiles(Cartella, "*_copy2_*"))
     End Sub
 
