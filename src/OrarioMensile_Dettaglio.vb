@@ -213,7 +213,7 @@ Public Class OrarioMensile_Dettaglio
         Next
         ' With fewer than four codes, the unused slots stay empty up to the right border. The last
         ' filled column therefore gets its own closing separator at the current Left.
-        If OrariTxtCollection.Count < 4 Then
+        If OrariTxtCollection.Count < ColonneDiStampaMin Then
             ' Disegna line separatore
             Dim lineHead As New DataDynamics.ActiveReports.Line
             With lineHead
@@ -261,19 +261,17 @@ Public Class OrarioMensile_Dettaglio
     End Sub
     ''' <summary>
     ''' Title text can wrap, so the heights are read here. The employee shape grows to cover the
-    ''' tallest title, and each title separator reaches its bottom. With no titles, MaxHeigt stays 0
+    ''' tallest title, and each title separator reaches its bottom. With no titles, MaxHeight stays 0
     ''' and the shape ends at the title row's Top.
     ''' </summary>
     Private Sub GroupHeader1_BeforePrint(ByVal sender As Object, ByVal e As EventArgs) Handles GroupHeader1.BeforePrint
-        Dim MaxHeigt As Single = 0
-        Dim Height As Single
+        Dim MaxHeight As Single = 0
         For Each Control As DataDynamics.ActiveReports.TextBox In OrariLblCollection
-            Height = Control.Height
-            If Height > MaxHeigt Then
-                MaxHeigt = Height
+            If Control.Height > MaxHeight Then
+                MaxHeight = Control.Height
             End If
         Next
-        ShapeDipendente.Height = lblGiornoText.Top + MaxHeigt
+        ShapeDipendente.Height = lblGiornoText.Top + MaxHeight
         For Each Sep As DataDynamics.ActiveReports.Line In lineTitleSepCollection
             Sep.Y2 = ShapeDipendente.Height
         Next
