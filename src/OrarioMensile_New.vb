@@ -147,7 +147,6 @@ Public Class OrarioMensile_New
         Dim txtTitoloPeriodoStampa As New DataDynamics.ActiveReports.Label
         With txtTitoloPeriodoStampa
             .Top = txtTitoloStampa.Top
-            .Font = PageStd.Font
             .Font = New Drawing.Font(PageStd.Font.Name, PageStd.Font.Size, FontStyle.Bold, GraphicsUnit.Point)
             .Width = txtData.Left - CmToInch(0.2F)
             .Alignment = TextAlignment.Right
@@ -226,8 +225,7 @@ Public Class OrarioMensile_New
         ' grand total, matching the fixed _999999999 columns below.
         Dim OrariTotaliCollection As New Dictionary(Of Double, OrariTotaliClass)
         '
-        Dim myTable As DataTable
-        myTable = New DataTable
+        Dim myTable As New DataTable
         With myTable.Columns
             .Add("Giorno", GetType(System.Int32))
             .Add("GiornoDescrizione", GetType(System.String))
@@ -260,7 +258,6 @@ Public Class OrarioMensile_New
             'Colleziono tutti gli orari di lavoro effettuato dal dipendente caricato in OrariInArchivio
             Dim NumDipendente As Integer = 0
             For Each Ora In OrariInArchivio
-                NumDipendente = 0
                 If IsStampaCommessa Then
                     NumDipendente = Ora.Commessa
                 Else
@@ -308,9 +305,7 @@ Public Class OrarioMensile_New
                             myTable.Columns.Add("Orario_" & Ora.CodiceOrario.ToString, GetType(System.String))
                             myTable.Columns.Add("Giorni_" & Ora.CodiceOrario.ToString, GetType(System.Double))
                             myTable.Columns.Add("Ore_" & Ora.CodiceOrario.ToString, GetType(System.Int32))
-                            ' Column lookups by name in a DataTable ignore case, so the Minuti_
-                            ' accesses below reach this column.
-                            myTable.Columns.Add("MInuti_" & Ora.CodiceOrario.ToString, GetType(System.Int32))
+                            myTable.Columns.Add("Minuti_" & Ora.CodiceOrario.ToString, GetType(System.Int32))
                             OrariTotaliCollection.Add(Ora.CodiceOrario, New OrariTotaliClass)
                         End If
                         '
