@@ -1,4 +1,4 @@
-' The jobs of ReportConfig_New, run as the example program runs them, and the rules they rest on.
+' The reports of ReportConfig_New, run as the example program runs them, and the rules they rest on.
 Imports DataDynamics.ActiveReports.Document
 Imports DataDynamics.ActiveReports.Viewer
 
